@@ -1,0 +1,7 @@
+Namespace POSReportClass
+    Public Class ClsInfo
+    End Class
+
+    Public Class ClsCompareReceipt
+    End Class
+End Namespace
