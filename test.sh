@@ -6,7 +6,7 @@ log=$(mktemp)
 setsid ./start >"$log" 2>&1 &
 site=$!
 trap 'kill -- -$site 2>/dev/null; while pgrep -g $site >/dev/null; do sleep 1; done; rm -f "$log"' EXIT
-for i in $(seq 300); do curl -sf "http://localhost:$PORT/view.aspx" >/dev/null && break; sleep 1; done
+for i in $(seq 300); do kill -0 $site 2>/dev/null || break; curl -sf "http://localhost:$PORT/view.aspx" >/dev/null && break; sleep 1; done
 mysql pos -e "REPLACE INTO mediaplayer VALUES (901,'clip.wmv'),(902,'MOVIE.AVI'),(903,'a&b.mpeg'),(904,NULL),(905,'x.mpg')"
 pass=0 fail=0
 check() {
