@@ -18,9 +18,9 @@ check() {
     done
     pass=$((pass + 1))
 }
-check wmv '?mediaID=901' '<div id="MediaFileName">ชื่อไฟล์ : clip.wmv</div>' 'type="video/x-ms-wmv"' 'data="'"$PWD"'/src/mediafiles\clip.wmv"'
+check wmv '?mediaID=901' '<div id="MediaFileName">ชื่อไฟล์ : clip.wmv</div>' 'type="video/x-ms-wmv"' 'data="/mediafiles/clip.wmv"'
 check 'upper-case AVI' '?mediaID=902' 'type="video/x-msvideo"'
-check 'mpeg, name encoded' '?mediaID=903' 'ชื่อไฟล์ : a&amp;b.mpeg' 'type="video/mpeg"' 'value="'"$PWD"'/src/mediafiles\a&amp;b.mpeg"'
+check 'mpeg, name encoded' '?mediaID=903' 'ชื่อไฟล์ : a&amp;b.mpeg' 'type="video/mpeg"' 'value="/mediafiles/a&amp;b.mpeg"'
 check 'other extension' '?mediaID=905' '<object type="" '
 check 'NULL file name' '?mediaID=904' '<div id="MediaFileName"></div>' '<div id="mediaplayer"></div>'
 check 'no mediaID' '' '<div id="MediaFileName"></div>' '<div id="mediaplayer"></div>'

@@ -31,10 +31,9 @@ Public Class MediaPlayer_Media_View
                 ' With no row or a null file name, neither control is filled in.
                 If Not IsDBNull(tb.Rows(0)("mediafilename")) Then
                     Dim filename As String = ""
-                    filename = Request.PhysicalApplicationPath()
-                    ' This builds a physical server path, e.g. the application folder plus
-                    ' "mediafiles\clip.wmv".
-                    filename += "mediafiles\" & tb.Rows(0)("mediafilename")
+                    filename = ResolveUrl("~/")
+                    ' This builds the file's URL under the application, e.g. "/mediafiles/clip.wmv".
+                    filename += "mediafiles/" & tb.Rows(0)("mediafilename")
 
                     Dim filetype As String = ""
                     ' Lower-casing lets ".AVI" or ".Wmv" match the lower-case cases in
@@ -46,7 +45,7 @@ Public Class MediaPlayer_Media_View
 
                     MediaFileName.InnerHtml = "ชื่อไฟล์ : " & Server.HtmlEncode(tb.Rows(0)("mediafilename").ToString())
 
-                    ' The path is HTML-encoded because it is placed inside double-quoted attribute
+                    ' The URL is HTML-encoded because it is placed inside double-quoted attribute
                     ' values in the markup below.
                     Dim filesrc As String = Server.HtmlEncode(filename)
 
